@@ -1,5 +1,3 @@
-Imports System.IO
-
 ' Each test reads what the coredll.dll stand-in wrote to COREDLL_LOG while it ran.
 Public Class Tests
     Private Function Run(job As Action) As String()
