@@ -1,4 +1,3 @@
-' Each test reads what the coredll.dll stand-in wrote to COREDLL_LOG while it ran.
 Public Class Tests
     Private Function Run(job As Action) As String()
         Dim log As String = Path.GetTempFileName()
