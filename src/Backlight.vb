@@ -9,7 +9,7 @@ Public Class Backlight
         D4 = 4
         PwrDeviceMaximum = 5
     End Enum
-    Private Declare Ansi Function SetPowerRequirement Lib "coredll.dll" (ByVal pvDevice As String, ByVal DeviceState As PowerState, ByVal DeviceFlags As Integer, ByVal pvSystemState As IntPtr, ByVal StateFlags As Integer) As IntPtr
+    Private Declare Ansi Function SetPowerRequirement Lib "coredll.dll" (<MarshalAs(UnmanagedType.LPWStr)> ByVal pvDevice As String, ByVal DeviceState As PowerState, ByVal DeviceFlags As Integer, ByVal pvSystemState As IntPtr, ByVal StateFlags As Integer) As IntPtr
     Private Declare Ansi Function ReleasePowerRequirement Lib "coredll.dll" (ByVal handle As IntPtr) As Integer
     Public Sub Activate()
         ' D0 holds the backlight at full power; the returned handle is needed to release it.

@@ -20,11 +20,11 @@ static void say(const char *format, ...) {
     if (out == stdout) fflush(out); else fclose(out);
 }
 
-intptr_t SetPowerRequirement(const char *device, int state, int deviceFlags, void *systemState, int stateFlags) {
+intptr_t SetPowerRequirement(const uint16_t *device, int state, int deviceFlags, void *systemState, int stateFlags) {
     for (int i = 0; i < 16; i++) {
         if (!requests[i][0]) {
-            snprintf(requests[i], sizeof requests[i], "%s", device);
-            say("SetPowerRequirement %s D%d: handle %d", device, state, i + 1);
+            for (int n = 0; n < 31 && (requests[i][n] = (char)device[n]); n++); /* UTF-16 name */
+            say("SetPowerRequirement %s D%d: handle %d", requests[i], state, i + 1);
             return i + 1;
         }
     }
