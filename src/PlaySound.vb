@@ -8,6 +8,17 @@ Public Class PlaySound
     ''' </summary>
     Private Declare Function PlaySoundW Lib "coredll.dll" Alias "PlaySoundW" (ByVal szSound() As Byte, ByVal hMod As IntPtr, ByVal playSoundFlags As Integer) As Integer
 
+    ' Playback reads the array after PlaySoundW returns, so it stays pinned until the next sound.
+    Private Shared playing As GCHandle
+    Private Shared Sub Play(ba() As Byte)
+        Dim last As GCHandle = playing
+        playing = GCHandle.Alloc(ba, GCHandleType.Pinned)
+        ' Flags 5 combine SND_ASYNC (1) and SND_MEMORY (4), so the call returns without waiting
+        ' for playback.
+        PlaySoundW(ba, System.IntPtr.Zero, 5)
+        If last.IsAllocated Then last.Free()
+    End Sub
+
     Public Shared Sub MenuPop()
         'Sound Effect when the menu is activated
         'Play embedded resource
@@ -19,9 +30,7 @@ Public Class PlaySound
         ' zero.
         ReDim ba(CInt(stm.Length))
         stm.Read(ba, 0, CInt(stm.Length))
-        ' Flags 5 combine SND_ASYNC (1) and SND_MEMORY (4), so the call returns without waiting
-        ' for playback.
-        PlaySoundW(ba, System.IntPtr.Zero, 5)
+        Play(ba)
     End Sub
     Public Shared Sub ClickItem()
         'Sound effect as click/selections are made
@@ -31,7 +40,7 @@ Public Class PlaySound
         Dim stm As Stream = myAssembly.GetManifestResourceStream("SciCalc.hwandsw.wav")
         ReDim ba(CInt(stm.Length))
         stm.Read(ba, 0, CInt(stm.Length))
-        PlaySoundW(ba, System.IntPtr.Zero, 5)
+        Play(ba)
     End Sub
     Public Shared Sub ClickGrid()
         'Sound effect for cell pushes
@@ -42,7 +51,7 @@ Public Class PlaySound
         Dim stm As Stream = myAssembly.GetManifestResourceStream("SciCalc.hwandsw.wav")
         ReDim ba(CInt(stm.Length))
         stm.Read(ba, 0, CInt(stm.Length))
-        PlaySoundW(ba, System.IntPtr.Zero, 5)
+        Play(ba)
     End Sub
     Public Shared Sub PressDown()
         'Play embedded resource
@@ -51,6 +60,6 @@ Public Class PlaySound
         Dim stm As Stream = myAssembly.GetManifestResourceStream("SciCalc.PressDown.wav")
         ReDim ba(CInt(stm.Length))
         stm.Read(ba, 0, CInt(stm.Length))
-        PlaySoundW(ba, System.IntPtr.Zero, 5)
+        Play(ba)
     End Sub
 End Class
