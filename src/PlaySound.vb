@@ -30,6 +30,7 @@ Public Class PlaySound
         ' zero.
         ReDim ba(CInt(stm.Length))
         stm.Read(ba, 0, CInt(stm.Length))
+        stm.Close()
         Play(ba)
     End Sub
     Public Shared Sub ClickItem()
@@ -40,6 +41,7 @@ Public Class PlaySound
         Dim stm As Stream = myAssembly.GetManifestResourceStream("SciCalc.hwandsw.wav")
         ReDim ba(CInt(stm.Length))
         stm.Read(ba, 0, CInt(stm.Length))
+        stm.Close()
         Play(ba)
     End Sub
     Public Shared Sub ClickGrid()
@@ -51,6 +53,7 @@ Public Class PlaySound
         Dim stm As Stream = myAssembly.GetManifestResourceStream("SciCalc.hwandsw.wav")
         ReDim ba(CInt(stm.Length))
         stm.Read(ba, 0, CInt(stm.Length))
+        stm.Close()
         Play(ba)
     End Sub
     Public Shared Sub PressDown()
@@ -60,6 +63,7 @@ Public Class PlaySound
         Dim stm As Stream = myAssembly.GetManifestResourceStream("SciCalc.PressDown.wav")
         ReDim ba(CInt(stm.Length))
         stm.Read(ba, 0, CInt(stm.Length))
+        stm.Close()
         Play(ba)
     End Sub
 End Class
