@@ -18,7 +18,7 @@ Public Class Backlight
     Public Sub Release()
         ' Zero means no request is held, so Release before Activate or twice does nothing.
         If handle.ToInt32() <> 0 Then
-            Dim i As Integer = ReleasePowerRequirement(handle)
+            ReleasePowerRequirement(handle)
             handle = IntPtr.Zero
         End If
     End Sub
